@@ -18,7 +18,6 @@ Public Class FormTests
             Threading.Thread.Sleep(20)
         End While
         Environment.SetEnvironmentVariable("SPMC_PORTS", String.Format("{0}/A:{0}/B:{0}/Gone", dir))
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         form = New SpmcVbSample.Form1
         form.Show()
         list = form.Controls("ListView1")

@@ -50,11 +50,7 @@ Public Class Monitoring
             If n > 0 Then
                 Dim data(n - 1) As Byte
                 Array.Copy(buf, data, n)
-                If context Is Nothing Then
-                    Deliver(data)
-                Else
-                    context.Post(AddressOf Deliver, data)
-                End If
+                context.Post(AddressOf Deliver, data)
             Else
                 If fd >= 0 AndAlso (n = 0 OrElse Marshal.GetLastWin32Error() <> EAGAIN) Then
                     ' the port has gone: open it again
