@@ -111,9 +111,8 @@ Public Class Form1
         Dim l As ListViewItem
         ' set the monitoring state to false to indicate that this device is not monitored
         For Each l In Me.ListView1.Items
-            ' Rows are matched by device name in the first column, so only the first row with that
-            ' name is reset.
-            If l.SubItems(0).Text = deviceName Then
+            ' Rows are matched by device name and port, as two devices can share a name.
+            If l.SubItems(0).Text = deviceName AndAlso l.SubItems(1).Text = dev.Port Then
                 l.Tag = False
                 l.Font = Control.DefaultFont
                 Exit For
