@@ -1,5 +1,4 @@
 ' Stand-in for the hhdspmcLib serial-port monitoring library: one serial port of this machine.
-Imports System.IO
 
 Public Class Device
     Private Declare Ansi Function readlink Lib "libc" (ByVal path As String, ByVal buf As Byte(), ByVal size As IntPtr) As Integer

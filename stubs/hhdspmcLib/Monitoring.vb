@@ -1,6 +1,4 @@
 ' Stand-in for the hhdspmcLib serial-port monitoring library: reads the data that arrives on a port.
-Imports System.Runtime.InteropServices
-Imports System.Threading
 
 Public Class Monitoring
     ' Mono's SerialPort can't open a pseudo-terminal (it sets DTR by an ioctl that a pty refuses),
