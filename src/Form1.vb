@@ -65,13 +65,13 @@ Public Class Form1
         ' The row index is used directly as an index into sm.Devices, so the list rows must stay
         ' in the same order RefreshDevices added them.
         Dim dev As Device = sm.Devices(ListView1.SelectedIndices(0))
-        Dim lb As System.Windows.Forms.TabPage
+        Dim page As System.Windows.Forms.TabPage
         Dim txt As String = dev.Port
         ' An empty port falls back to the device name for the tab caption.
         If txt.Length = 0 Then txt = dev.Name
-        lb = New System.Windows.Forms.TabPage(txt)
-        TabControl1.Controls.Add(lb)
-        Dim ev As New Listener(lb, mon)
+        page = New System.Windows.Forms.TabPage(txt)
+        TabControl1.Controls.Add(page)
+        Dim ev As New Listener(page, mon)
 
         mon.Connect(dev)
         Dim [me] As New Monitoring
