@@ -74,10 +74,10 @@ Public Class Form1
         Dim ev As New Listener(page, mon)
 
         mon.Connect(dev)
-        Dim [me] As New Monitoring
-        [me].listener = ev
-        [me].monitor = mon
-        CurrentMonitors.Add([me])
+        Dim entry As New Monitoring
+        entry.listener = ev
+        entry.monitor = mon
+        CurrentMonitors.Add(entry)
         With ListView1.SelectedItems(0)
             .Tag = True
             .Font = New Font(.Font, .Font.Style Or FontStyle.Bold)
